@@ -50,12 +50,9 @@ class Request : SimpleWorkerRequest
 	public override string[][] GetUnknownRequestHeaders() { return _headers.Where(h => GetKnownRequestHeaderIndex(h[0]) < 0).ToArray(); }
 	public override byte[] GetPreloadedEntityBody() { return _body; }
 	public override bool IsEntireEntityBodyIsPreloaded() { return true; }
-	public override int GetTotalEntityBodyLength() { return _body.Length; }
-	public override int ReadEntityBody(byte[] buffer, int size) { return 0; }
 	public override void SendStatus(int statusCode, string statusDescription) { Status = statusCode; }
 	public override void SendKnownResponseHeader(int index, string value) { if (index == HeaderContentType) ContentType = value; }
 	public override void SendResponseFromMemory(byte[] data, int length) { Output.Write(data, 0, length); }
-	public override void FlushResponse(bool finalFlush) { }
 	public override void EndOfRequest() { Ended.Set(); }
 }
 

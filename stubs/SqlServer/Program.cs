@@ -52,8 +52,6 @@ static class Program
 						PreLogin(w);
 					else if (type == 0x10)
 						LoginAck(w);
-					else if (type == 0x06)
-						Done(w, 0xFD, 0x20, 0, 0);
 					else
 					{
 						try
@@ -168,8 +166,7 @@ static class Program
 	{
 		BinaryReader r = new BinaryReader(new MemoryStream(message));
 		r.ReadBytes(r.ReadInt32() - 4);
-		int nameLength = r.ReadUInt16();
-		if (nameLength == 0xFFFF ? r.ReadUInt16() != 10 : Encoding.Unicode.GetString(r.ReadBytes(nameLength * 2)).ToLowerInvariant() != "sp_executesql")
+		if (r.ReadUInt16() != 0xFFFF || r.ReadUInt16() != 10)
 			throw new NotSupportedException("Only sp_executesql is supported.");
 		r.ReadUInt16();
 		string sql = null;
@@ -193,30 +190,15 @@ static class Program
 		if (type == 0x26)
 		{
 			r.ReadByte();
-			switch (r.ReadByte())
-			{
-				case 0: return null;
-				case 1: return r.ReadByte();
-				case 2: return r.ReadInt16();
-				case 4: return r.ReadInt32();
-				default: return r.ReadInt64();
-			}
+			if (r.ReadByte() == 0)
+				return null;
+			return r.ReadInt32();
 		}
 		if (type != 0xE7)
 			throw new NotSupportedException("Parameter type 0x" + type.ToString("X2") + " is not supported.");
-		int maxLength = r.ReadUInt16();
-		r.ReadBytes(5);
-		if (maxLength != 0xFFFF)
-		{
-			int length = r.ReadUInt16();
-			return length == 0xFFFF ? null : Encoding.Unicode.GetString(r.ReadBytes(length));
-		}
-		if (r.ReadUInt64() == ulong.MaxValue)
-			return null;
-		MemoryStream text = new MemoryStream();
-		for (int chunk; (chunk = r.ReadInt32()) != 0; )
-			text.Write(r.ReadBytes(chunk), 0, chunk);
-		return Encoding.Unicode.GetString(text.ToArray());
+		r.ReadBytes(7);
+		int length = r.ReadUInt16();
+		return length == 0xFFFF ? null : Encoding.Unicode.GetString(r.ReadBytes(length));
 	}
 
 	// Runs the statements and writes each result set (INT or NVARCHAR columns) or count of rows affected.
