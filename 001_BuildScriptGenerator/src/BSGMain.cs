@@ -25,7 +25,12 @@ namespace BuildScriptGenerator
 			StreamWriter sw = new StreamWriter(outputFile);
 			
 			BSGConfig myBSGConfig = new BSGConfig();
-			myBSGConfig.Load(path);
+			if (!myBSGConfig.Load(path))
+			{
+				Console.WriteLine("Cannot load BSG_dev.xml or BSG_bld.xml.");
+				Environment.ExitCode = 1;
+				return;
+			}
 			solutions.BSGConfig = myBSGConfig;
 			
 			// The scan must finish before anything is written, because the header and the all

@@ -19,7 +19,8 @@ namespace BuildScriptGenerator
 		}
 		
 		/// <summary>
-		/// File name of the Release output only. It is null when the type is unsupported.
+		/// File name of the Release output only. It is null when the type is unsupported or the project
+		/// names no output file, as a C++ project without a linker tool.
 		/// </summary>
 		public string OutputFile
 		{
@@ -237,6 +238,8 @@ namespace BuildScriptGenerator
 			XPathNodeIterator iterator = _navigator.Select(XPath);
 			if (iterator.MoveNext())
 				outputFile = iterator.Current.Value;
+			else
+				return null;
 			
 			// The token is matched case-insensitively, but the first nine characters (the length
 			// of "$(OutDir)") are what gets replaced. For example, "$(OutDir)/Foo.dll" with

@@ -210,6 +210,8 @@ namespace BuildScriptGenerator
 			
 			foreach (DotNetProject project in Projects)
 			{
+				if (project.OutputFile == null)
+					continue;
 				if (!first)
 				{
 					sw.WriteLine("\\");
@@ -237,7 +239,8 @@ namespace BuildScriptGenerator
 		
 		/// <summary>
 		/// Web services get only their Release assembly, copied into bin, with the site files one
-		/// level up. Other projects get Release and Debug copies, plus the Debug .pdb files.
+		/// level up. Other projects get Release and Debug copies, plus the Debug .pdb files. A project
+		/// with no output file gets nothing.
 		/// </summary>
 		public void WritePostBuild(StreamWriter sw)
 		{   
@@ -245,6 +248,8 @@ namespace BuildScriptGenerator
 		
 			foreach (DotNetProject project in Projects)
 			{
+				if (project.OutputFile == null)
+					continue;
 				if (_solutions.BSGConfig.ReposRoot != "")
 				{
 					if (project.IsWebService)

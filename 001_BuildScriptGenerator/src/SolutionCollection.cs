@@ -28,7 +28,8 @@ namespace BuildScriptGenerator
 		
 		/// <summary>
 		/// The all target depends on every project's repository file. Each file is also registered
-		/// for reference lookup, so this must precede every WriteSolution.
+		/// for reference lookup, so this must precede every WriteSolution. A project with no output
+		/// file has neither.
 		/// </summary>
 		public void WriteAllTask(StreamWriter sw)
 		{   
@@ -37,6 +38,8 @@ namespace BuildScriptGenerator
 			foreach (DotNetSolution solution in this)
 				foreach (DotNetProject project in solution.Projects)
 				{
+					if (project.OutputFile == null)
+						continue;
 					sw.WriteLine(" \\");
 					sw.Write("\t\"" + project.DefaultReposFile + "\"");
 					AddOutputFile(project.DefaultReposFile);

@@ -142,12 +142,17 @@ namespace BuildScriptGenerator.Tests
 		[Fact]
 		public void CppOutputDirectoryAndAReferenceFoundByAssemblyNameOnly()
 		{
-			Solution("src/Native/Native.sln", "Native\\Native.vcproj");
+			// Static.vcproj has no linker tool: its files are listed, but it has no target and no copies.
+			Solution("src/Native/Native.sln", "Native\\Native.vcproj", "Static\\Static.vcproj");
 			Write("src/Native/Native/Native.vcproj", "<VisualStudioProject ProjectType=\"Visual C++\"><Configurations>" +
 				"<Configuration Name=\"Release|Win32\" OutputDirectory=\"Rel\"><Tool Name=\"VCLinkerTool\" OutputFile=\"$(OutDir)/Native.dll\" /></Configuration>" +
 				"<Configuration Name=\"Debug|Win32\" OutputDirectory=\"Dbg\"><Tool Name=\"VCLinkerTool\" OutputFile=\"$(OUTDIR)/Native.dll\" /></Configuration>" +
 				"</Configurations><Files><Filter><File RelativePath=\"native.cpp\" /></Filter></Files></VisualStudioProject>");
 			Write("src/Native/Native/native.cpp", "");
+			Write("src/Native/Static/Static.vcproj", "<VisualStudioProject ProjectType=\"Visual C++\"><Configurations>" +
+				"<Configuration Name=\"Release|Win32\"><Tool Name=\"VCLibrarianTool\" OutputFile=\"$(OutDir)/Static.lib\" /></Configuration>" +
+				"</Configurations><Files><Filter><File RelativePath=\"static.cpp\" /></Filter></Files></VisualStudioProject>");
+			Write("src/Native/Static/static.cpp", "");
 			Solution("src/User/User.sln", "User\\User.csproj");
 			Project("src/User/User/User.csproj", "Exe", "Local", "<Reference Name=\"Native\" AssemblyName=\"Native\" /><Reference Name=\"Bare\" />", "Main.cs");
 
@@ -157,6 +162,8 @@ namespace BuildScriptGenerator.Tests
 			Assert.Contains("\tcopy \"" + Full("src/Native/Native/Rel/Native.dll") + "\" ", mak);
 			Assert.Contains("\tcopy \"" + Full("src/Native/Native/Dbg/Native.dll") + "\" ", mak);
 			Assert.Contains("\t\"" + Full("src/Native/Native/native.cpp") + "\"", mak);
+			Assert.Contains("\t\"" + Full("src/Native/Static/static.cpp") + "\"", mak);
+			Assert.DoesNotContain("Static.lib", mak);
 			string userPart = mak.Substring(mak.IndexOf("# User.exe"));
 			Assert.Contains("REFERENCES = \\" + Environment.NewLine + "\t\"" + Full("src/MyLatestBuild/Release/Native.dll") + "\" " + Environment.NewLine, userPart);
 		}

@@ -77,10 +77,9 @@ Public Class HiResPerformanceTimer
   Dim _StopTick As ULong
   Dim _Elapsed As ULong
   ''' <summary>
-  ''' Starting at 1, and AvgReset restoring 1, keeps AvgElapsed from dividing by zero. With nothing
-  ''' recorded, it returns 0.
+  ''' The number of Start/Stop pairs since AvgReset. With nothing recorded, AvgElapsed returns 0.
   ''' </summary>
-  Dim _IterationCounter As Integer = 1
+  Dim _IterationCounter As Integer = 0
   Dim _ElapsedAccu As Decimal
   Dim _IsRunning As Boolean = False
 
@@ -141,7 +140,7 @@ Public Class HiResPerformanceTimer
       If _IsRunning Then
         Return ((CurrentTick - StartTick) / TickFrequency)
       Else
-        Return ((CDec(StopTick - StartTick) - TimerOverhead) / TickFrequency)
+        Return ((CDec(StopTick - StartTick) / TickFrequency) - TimerOverhead)
       End If
     End Get
     ' No Setter
@@ -153,6 +152,7 @@ Public Class HiResPerformanceTimer
 
   ReadOnly Property AvgElapsed() As Decimal
     Get
+      If _IterationCounter = 0 Then Return 0
       Return (Convert.ToDecimal(_ElapsedAccu) / _IterationCounter)
     End Get
     ' No Setter
@@ -208,7 +208,7 @@ Public Class HiResPerformanceTimer
 
   Public Sub AvgReset()
     _ElapsedAccu = 0
-    _IterationCounter = 1
+    _IterationCounter = 0
   End Sub
 #End Region
 
@@ -232,9 +232,8 @@ Public Class HiResPerformanceTimer
       [Stop]()
       dTmp1 += (Convert.ToDecimal(_StopTick) - Convert.ToDecimal(_StartTick))
     Next
-    ' Iterations is 1001 here, because the counter starts at 1 and each of the 1000 Stop calls
-    ' adds one. For example, 5000 summed ticks / 1001 ≈ 4.995 ticks, and at 10,000,000 Hz that is
-    ' about 0.0000005 s.
+    ' Iterations is 1000 here, one for each Stop call. For example, 5000 summed ticks / 1000 = 5
+    ' ticks, and at 10,000,000 Hz that is 0.0000005 s.
     _TimerOverhead = (dTmp1 / Convert.ToDecimal(Iterations)) / TickFrequency
 
     ' This must follow the calibration loop, which ran Stop and so filled _ElapsedAccu and

@@ -5,7 +5,7 @@ Public Class HiResPerformanceTimerTests
     Public Sub TimesPausesAndAveragesThem()
         Dim timer As New OrdersClientTS.HiResPerformanceTimer()
         Assert.InRange(timer.TimerOverhead, 0D, 0.001D)
-        Assert.Equal(1, timer.Iterations)
+        Assert.Equal(0, timer.Iterations)
 
         timer.Start()
         Thread.Sleep(200)
@@ -13,16 +13,17 @@ Public Class HiResPerformanceTimerTests
         timer.Stop()
         Dim first As Decimal = timer.Elapsed
         Assert.InRange(first / 0.2D, 0.95D, 5D)
+        Assert.Equal(first, timer.AvgElapsed)
 
         timer.Start()
         Thread.Sleep(100)
         timer.Stop()
         Assert.InRange(timer.Elapsed / 0.1D, 0.95D, 5D)
-        Assert.Equal(3, timer.Iterations)
-        Assert.Equal((first + timer.Elapsed) / 3, timer.AvgElapsed)
+        Assert.Equal(2, timer.Iterations)
+        Assert.Equal((first + timer.Elapsed) / 2, timer.AvgElapsed)
 
         timer.AvgReset()
-        Assert.Equal(1, timer.Iterations)
+        Assert.Equal(0, timer.Iterations)
         Assert.Equal(0D, timer.AvgElapsed)
     End Sub
 
