@@ -39,20 +39,20 @@ namespace BuildScriptGenerator
 		}
 		
 		/// <summary>
-		/// BSGConfigFile is a directory, not a file. BSG_dev.xml is preferred over BSG_bld.xml. If
-		/// neither exists, only the default repository root is set and Load still returns true.
+		/// BSG_dev.xml is preferred over BSG_bld.xml. If neither exists, only the default
+		/// repository root is set and Load still returns true.
 		/// </summary>
-		public bool Load(string BSGConfigFile)
+		public bool Load(string BSGConfigDirectory)
 		{
 			try
 			{
 				string			BSGFile;
 				
-				BSGFile = Path.Combine(BSGConfigFile, "BSG_dev.xml");
+				BSGFile = Path.Combine(BSGConfigDirectory, "BSG_dev.xml");
 				FileInfo	file = new FileInfo(BSGFile);
 				if (!file.Exists)
 				{
-					BSGFile = Path.Combine(BSGConfigFile, "BSG_bld.xml");
+					BSGFile = Path.Combine(BSGConfigDirectory, "BSG_bld.xml");
 					file = new FileInfo(BSGFile);
 				}
 				string		latestRoot = null; 
@@ -66,7 +66,7 @@ namespace BuildScriptGenerator
 					string solution;
 					while (iterator.MoveNext())
 					{
-						solution = Path.GetFullPath(Path.Combine(BSGConfigFile, iterator.Current.Value));
+						solution = Path.GetFullPath(Path.Combine(BSGConfigDirectory, iterator.Current.Value));
 						// A duplicate name makes Hashtable.Add throw, so Load returns false, and
 						// the entries added before it stay.
 						_excludedSolutions.Add(solution.ToUpper(), solution);
@@ -74,7 +74,7 @@ namespace BuildScriptGenerator
 					
 					iterator = navigator.Select("/BSGConfiguration/ExcludedFromBuild/Directories/Directory");
 					while (iterator.MoveNext())
-						_excludedDirectories.Add(Path.GetFullPath(Path.Combine(BSGConfigFile, (string)iterator.Current.Evaluate("string(@Name)"))).ToUpper(), (string)iterator.Current.Evaluate("string(@Recursive)"));
+						_excludedDirectories.Add(Path.GetFullPath(Path.Combine(BSGConfigDirectory, (string)iterator.Current.Evaluate("string(@Name)"))).ToUpper(), (string)iterator.Current.Evaluate("string(@Recursive)"));
 						
 					iterator = navigator.Select("/BSGConfiguration/General/@LatestRoot");
 					if (iterator.MoveNext())
@@ -87,7 +87,7 @@ namespace BuildScriptGenerator
 				
 				if (latestRoot == null)
 					latestRoot = "MyLatestBuild";
-				_reposRoot = Path.GetFullPath(Path.Combine(BSGConfigFile, latestRoot));
+				_reposRoot = Path.GetFullPath(Path.Combine(BSGConfigDirectory, latestRoot));
 			}
 			catch
 			{

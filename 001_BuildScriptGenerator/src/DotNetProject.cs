@@ -250,10 +250,7 @@ namespace BuildScriptGenerator
 				XPath = String.Format("/VisualStudioProject/Configurations/Configuration[@Name='{0}|Win32']/@OutputDirectory", config);
 				iterator = _navigator.Select(XPath);
 				if (iterator.MoveNext())
-				{
-					string s = iterator.Current.Value;
-					outputFile = outputFile.Replace(outputFile.Substring(0, 9), s);
-				}
+					outputFile = outputFile.Replace(outputFile.Substring(0, 9), iterator.Current.Value);
 			}
 				
 			return Path.GetFullPath(Path.Combine(ProjectDirectory, outputFile));
