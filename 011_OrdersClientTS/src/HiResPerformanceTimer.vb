@@ -140,7 +140,7 @@ Public Class HiResPerformanceTimer
       If _IsRunning Then
         Return ((CurrentTick - StartTick) / TickFrequency)
       Else
-        Return ((CDec(StopTick - StartTick) / TickFrequency) - TimerOverhead)
+        Return (((StopTick - StartTick) / TickFrequency) - TimerOverhead)
       End If
     End Get
     ' No Setter
@@ -153,7 +153,7 @@ Public Class HiResPerformanceTimer
   ReadOnly Property AvgElapsed() As Decimal
     Get
       If _IterationCounter = 0 Then Return 0
-      Return (Convert.ToDecimal(_ElapsedAccu) / _IterationCounter)
+      Return (_ElapsedAccu / _IterationCounter)
     End Get
     ' No Setter
   End Property
